@@ -1606,7 +1606,7 @@ Public Class claActBDCnt
             Case 151
                 strCveX = "47.9"
                 strDesX = "PASIVOS NO CIRCULANTES"
-                strSta = "0"
+                strSta = "1"
             Case 152
                 strCveX = "48"
                 strDesX = "ACREEDORES A LARGO PLAZO"
@@ -1742,6 +1742,7 @@ Public Class claActBDCnt
             Case 192
                 strCveX = "58"
                 strDesX = "DEVOLUCIONES, DESCUENTOS Y REBAJAS SOBRE VENTAS"
+                strSta = "2"
             Case 193
                 strCveX = "58.1"
                 strDesX = "DEVOLUCIONES, DESCUNTOS Y REBAJAS SOBRE VENTAS A TASA GENERAL"
